@@ -35,3 +35,16 @@ Friend Module Windows
     End Function
 
 End Module
+
+''' <summary>Reaches the private members of a form that its own Load handler uses.</summary>
+Friend Module Privates
+
+    Sub CallPrivate(ByVal target As Object, ByVal name As String)
+        target.GetType().GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, Nothing)
+    End Sub
+
+    Sub SetPrivate(ByVal target As Object, ByVal name As String, ByVal value As Object)
+        target.GetType().GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(target, value)
+    End Sub
+
+End Module

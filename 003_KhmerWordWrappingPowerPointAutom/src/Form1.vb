@@ -211,11 +211,10 @@ Public Class Form1
             Select Case add.Substring(0, 4)
                 Case "Grou"
                     If HasTable = True Then
-                        ' The last character is dropped, which is the separator after the final
-                        ' word when that word is not a space. In the example above, the result is
-                        ' "AB" + ZWSP + "C".
+                        ' The separator after the final word is dropped, and a final space stays.
+                        ' In the example above, the result is "AB" + ZWSP + "C".
                         shape.Table.Cell(IndexofRow, IndexofColumn).Shape.TextFrame.TextRange.Sentences(index).Text = _
-                        strwrapping.Substring(0, strwrapping.Length - 1)
+                        strwrapping.TrimEnd(ChrW(8203))
                     Else
                         ' A group item keeps its trailing separator because the whole text is
                         ' replaced, not just one sentence.
@@ -224,7 +223,7 @@ Public Class Form1
                     End If
                 Case "Text", "Oval", "Rect", "Auto"
                     shape.TextFrame.TextRange.Sentences(index).Text = _
-                    strwrapping.Substring(0, strwrapping.Length - 1)
+                    strwrapping.TrimEnd(ChrW(8203))
                 ' Any other prefix leaves the shape untouched.
                 Case Else
                     Exit Sub
