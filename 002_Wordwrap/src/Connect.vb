@@ -27,6 +27,23 @@ Partial Public Class Connect
 	End Sub
 
 	''' <summary>
+	''' Adds the button that starts the tool to the host's Standard command bar.
+	''' </summary>
+	Public Sub OnStartupComplete(ByRef custom As System.Array) Implements Extensibility.IDTExtensibility2.OnStartupComplete
+		MyButton = applicationObject.CommandBars("Standard").Controls.Add()
+		MyButton.Caption = "Khmer Word Wrap"
+	End Sub
+
+	Public Sub OnBeginShutdown(ByRef custom As System.Array) Implements Extensibility.IDTExtensibility2.OnBeginShutdown
+
+	End Sub
+
+	Public Sub OnDisconnection(ByVal RemoveMode As Extensibility.ext_DisconnectMode, ByRef custom As System.Array) Implements Extensibility.IDTExtensibility2.OnDisconnection
+		MyButton.Delete()
+		MyButton = Nothing
+	End Sub
+
+	''' <summary>
 	''' When the add-in is loaded after the host has started, the host does not raise
 	''' OnStartupComplete, so this method calls it directly.
 	''' </summary>
