@@ -5,6 +5,12 @@ Public Class AddInTests
 
     Private ReadOnly custom As Array = New Object() {}
 
+    ''' <summary>Creates the add-in by its ProgId, as Office does, and connects it to the host.</summary>
+    Private Function Connected(ByVal host As HostApplication, ByVal mode As ext_ConnectMode) As IDTExtensibility2
+        Connected = CreateObject("Wordwrap.Connect")
+        Connected.OnConnection(host, mode, Nothing, custom)
+    End Function
+
     Private Function Captions(ByVal host As HostApplication) As IEnumerable(Of String)
         Return host.CommandBars("Standard").Controls.Select(Function(button) button.Caption)
     End Function
@@ -12,13 +18,11 @@ Public Class AddInTests
     <Fact>
     Public Sub TheButtonAppearsOnceTheHostHasStarted()
         Dim late As New HostApplication("Microsoft Word")
-        Dim addIn As IDTExtensibility2 = CreateObject("Wordwrap.Connect")
-        addIn.OnConnection(late, ext_ConnectMode.ext_cm_AfterStartup, Nothing, custom)
+        Connected(late, ext_ConnectMode.ext_cm_AfterStartup)
         Assert.Equal({"Khmer Word Wrap"}, Captions(late))
 
         Dim starting As New HostApplication("Microsoft PowerPoint")
-        addIn = CreateObject("Wordwrap.Connect")
-        addIn.OnConnection(starting, ext_ConnectMode.ext_cm_Startup, Nothing, custom)
+        Dim addIn As IDTExtensibility2 = Connected(starting, ext_ConnectMode.ext_cm_Startup)
         Assert.Empty(Captions(starting))
         addIn.OnStartupComplete(custom)
         Assert.Equal({"Khmer Word Wrap"}, Captions(starting))
@@ -27,9 +31,7 @@ Public Class AddInTests
     <Fact>
     Public Sub DisconnectingRemovesTheButton()
         Dim host As New HostApplication("Microsoft Word")
-        Dim addIn As IDTExtensibility2 = CreateObject("Wordwrap.Connect")
-        addIn.OnConnection(host, ext_ConnectMode.ext_cm_AfterStartup, Nothing, custom)
-        addIn.OnDisconnection(ext_DisconnectMode.ext_dm_UserClosed, custom)
+        Connected(host, ext_ConnectMode.ext_cm_AfterStartup).OnDisconnection(ext_DisconnectMode.ext_dm_UserClosed, custom)
         Assert.Empty(Captions(host))
     End Sub
 
