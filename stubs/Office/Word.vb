@@ -52,17 +52,16 @@ Namespace Word
         Public ReadOnly Iterator Property Paragraphs As IEnumerable(Of Paragraph)
             Get
                 Dim index As Integer = 0
-                Do While index < Text.Split(CChar(vbCr)).Length - 1
+                Do While index < Text.Split(ControlChars.Cr).Length - 1
                     Yield New Paragraph(Me, index)
                     index += 1
                 Loop
             End Get
         End Property
 
-        Friend Function Track(ByVal range As Range) As Range
+        Friend Sub Track(ByVal range As Range)
             ranges.Add(range)
-            Return range
-        End Function
+        End Sub
 
         ''' <summary>
         ''' Replaces the text from start to end; each range moves with the text that follows it.
@@ -73,6 +72,9 @@ Namespace Word
                 If range.Start > start Then range.Start = Math.Max(range.Start + value.Length - [end] + start, start + value.Length)
                 If range.End > start Then range.End = Math.Max(range.End + value.Length - [end] + start, start + value.Length)
             Next
+        End Sub
+
+        Friend Sub Save()
             File.WriteAllText(path, Text.Replace(vbCr, Environment.NewLine))
         End Sub
 
@@ -92,9 +94,9 @@ Namespace Word
             Get
                 Dim start As Integer = 0
                 For k As Integer = 1 To index
-                    start = document.Text.IndexOf(vbCr, start) + 1
+                    start = document.Text.IndexOf(ControlChars.Cr, start) + 1
                 Next
-                Return New Range(document, start, document.Text.IndexOf(vbCr, start) + 1)
+                Return New Range(document, start, document.Text.IndexOf(ControlChars.Cr, start) + 1)
             End Get
         End Property
 
@@ -123,6 +125,7 @@ Namespace Word
             End Get
             Set(ByVal value As String)
                 document.Replace(Start, [End], value)
+                document.Save()
             End Set
         End Property
 
@@ -160,7 +163,7 @@ Namespace Word
             Dim t As String = range.Text
             Starts = New List(Of Integer)
             For k As Integer = 0 To t.Length - 1
-                If k = 0 OrElse t(k - 1) = vbCr OrElse t(k) = vbCr OrElse (t(k - 1) = " "c AndAlso t(k) <> " "c) Then Starts.Add(range.Start + k)
+                If k = 0 OrElse t(k - 1) = ControlChars.Cr OrElse t(k) = ControlChars.Cr OrElse (t(k - 1) = " "c AndAlso t(k) <> " "c) Then Starts.Add(range.Start + k)
             Next
             Starts.Add(range.End)
         End Function
@@ -213,6 +216,7 @@ Namespace Word
                 range.document.Replace(range.Start + at, range.Start + at + Text.Length, Replacement.Text)
                 at = range.Text.IndexOf(Text, at + Replacement.Text.Length, comparison)
             Loop
+            range.document.Save()
         End Function
 
     End Class
