@@ -43,6 +43,8 @@ Public Class TextFileTests
         Dim messages As List(Of String) = Answering(Sub() window.bntWraptext.PerformClick())
         Assert.Equal({"Already finished wrapping..."}, messages)
         Assert.Equal(String.Join(ChrW(&H200B), {"ខ្ញុំ", "ទៅ", "សាលារៀន", " abc", "ខ្ញុំ", "ទៅ", "កាត់", ""}), File.ReadAllText(window.tbOutputfile.Text))
+        ' The input is released once it has been read.
+        File.WriteAllText(window.tbInputFile.Text, "")
     End Sub
 
     <Fact>

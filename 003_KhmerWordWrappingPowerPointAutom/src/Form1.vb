@@ -88,10 +88,10 @@ Public Class Form1
                             'Find the shapecount 
                             ' for Group, Table, Text and Oval Shape
                             Select Case atype
-                                Case "Grou"
-                                    ' Only a shape whose name starts with "Grou" can reach
-                                    ' getTableData here. Setting shapecount to 0 then skips the
-                                    ' per-item loop below.
+                                Case "Grou", "Tabl"
+                                    ' A table, whose name starts with "Tabl", or a group that holds
+                                    ' one reaches getTableData here. Setting shapecount to 0 then
+                                    ' skips the per-item loop below.
                                     If (myshape.HasTable = MsoTriState.msoFalse) Then
                                         shapecount = myshape.GroupItems.Count
                                     Else
@@ -166,6 +166,7 @@ Public Class Form1
         Catch ex As Exception
 
             MsgBox(ex.Message & vbCrLf & "Exception Source : " & ex.Source, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "Northwind Language Lab")
+            End
 
         End Try
     End Sub
@@ -209,7 +210,7 @@ Public Class Form1
             Next
 
             Select Case add.Substring(0, 4)
-                Case "Grou"
+                Case "Grou", "Tabl"
                     If HasTable = True Then
                         ' The separator after the final word is dropped, and a final space stays.
                         ' In the example above, the result is "AB" + ZWSP + "C".

@@ -46,7 +46,7 @@ Public Class KhWordWrap
 
             ' Only a path whose second character is a colon, such as C:\docs, becomes the dialog's
             ' start folder.
-            If tbInputFile.Text <> "" AndAlso tmpChars(1) = ":" Then
+            If tmpChars.Length > 1 AndAlso tmpChars(1) = ":" Then
                 OpenFileDialog2.InitialDirectory = tmpInputDirectory
             End If
             OpenFileDialog2.Filter = "txt files (*.txt)|*.txt"
@@ -113,6 +113,7 @@ Public Class KhWordWrap
             MsgBox("Already finished wrapping...", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "Sample Language Lab")
             olWord = Nothing
         Catch ex As Exception
+            lbProcessing.Text = ""
             MsgBox(ex.Message + ControlChars.CrLf + "Exception Source : " & ex.Source, MsgBoxStyle.Critical, "Sample Language Lab")
         End Try
     End Sub
@@ -127,6 +128,7 @@ Public Class KhWordWrap
             sr = File.OpenText(fileName)
             Dim sr1 As StreamReader = New StreamReader(fileName, System.Text.Encoding.Default)
             strReturn = sr1.ReadToEnd()
+            sr1.Close()
             sr.Close()
         Catch
             Throw New Exception("The source file does not exist..")
