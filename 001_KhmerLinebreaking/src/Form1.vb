@@ -30,7 +30,7 @@ Public Class Form1
 
             ' End runs after both success and failure, so the form never stays open; all the work
             ' happens in this Load handler.
-            MsgBox("Already finished Line breaking", 64, "Sample Language Team")
+            MsgBox("Already finished Line breaking", MsgBoxStyle.Information, "Sample Language Team")
         Catch ex As Exception
             MsgBox(ex.Message & _
                    ControlChars.CrLf & _
