@@ -51,9 +51,6 @@ Partial Public Class Connect
        
         applicationObject = application
         addInInstance = addInInst
-
-        applicationObject = application
-        addInInstance = addInInst
         If connectMode <> Extensibility.ext_ConnectMode.ext_cm_Startup Then
             OnStartupComplete(custom)
         End If
