@@ -25,8 +25,8 @@ Public Class Form1
 #Region " Form Variables Declaration "
 
     ''' <summary>
-    ''' Every later read goes through ppapp.ActivePresentation, so pppresent is assigned but the
-    ''' shown code never reads it.
+    ''' Every later read goes through ppapp.ActivePresentation, so pppresent is assigned but
+    ''' nothing reads it.
     ''' </summary>
     Private ppapp As Microsoft.Office.Interop.PowerPoint.Application
     Private pppresent As Microsoft.Office.Interop.PowerPoint.Presentation
@@ -72,7 +72,7 @@ Public Class Form1
 
                             Dim myshape As Microsoft.Office.Interop.PowerPoint.Shape = shape
                             Dim atype As String
-                            shapename = myshape.Name.ToString
+                            shapename = myshape.Name
                             ' The four-letter prefix decides the path. For example, "Group 3"
                             ' gives "Grou", "TextBox 2" gives "Text" and "Rectangle 1" gives
                             ' "Rect".
@@ -83,7 +83,7 @@ Public Class Form1
                             Dim IndexofColumn As Integer
                             Dim str As String
                             Dim type As String
-                            Dim adding As String
+                            Dim itemname As String
 
                             'Find the shapecount 
                             ' for Group, Table, Text and Oval Shape
@@ -121,8 +121,8 @@ Public Class Form1
                                         Case "Grou"
                                             ' For a group item, the whole text of the item is
                                             ' taken at once and is not split into sentences.
-                                            adding = myshape.GroupItems(IndexofGroup).Name.ToString
-                                            Select Case adding.Substring(0, 4)
+                                            itemname = myshape.GroupItems(IndexofGroup).Name
+                                            Select Case itemname.Substring(0, 4)
                                                 Case "Text", "Oval", "Rect", "Auto"
                                                     str = myshape.GroupItems(IndexofGroup).TextFrame.TextRange.Text
                                                 Case Else
@@ -172,13 +172,13 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' The name prefix in add chooses the target, which is a table cell sentence, a whole group
-    ''' item, or a sentence of the shape. For tables, IndexofRow and IndexofColumn choose the cell
-    ''' and index chooses the sentence.
+    ''' The name prefix in shapename chooses the target, which is a table cell sentence, a whole
+    ''' group item, or a sentence of the shape. For tables, IndexofRow and IndexofColumn choose the
+    ''' cell and index chooses the sentence.
     ''' </summary>
     Private Sub generateWordWrap(ByVal shape As Microsoft.Office.Interop.PowerPoint.Shape, _
                                 ByVal str As String, _
-                                ByVal add As String, _
+                                ByVal shapename As String, _
                                 Optional ByVal index As Integer = Nothing, _
                                 Optional ByRef IndexofRow As Integer = 1, _
                                 Optional ByRef IndexofColumn As Integer = 1, _
@@ -203,13 +203,13 @@ Public Class Form1
             ' segments "AB", "C" give "AB" + ZWSP + "C" + ZWSP.
             For Each strword In collection
                 If strword.Word <> " " Then
-                    strwrapping = strwrapping + strword.Word + CStr(ChrW(8203))
+                    strwrapping = strwrapping + strword.Word + ChrW(8203)
                 Else
                     strwrapping = strwrapping + strword.Word
                 End If
             Next
 
-            Select Case add.Substring(0, 4)
+            Select Case shapename.Substring(0, 4)
                 Case "Grou", "Tabl"
                     If HasTable = True Then
                         ' The separator after the final word is dropped, and a final space stays.
@@ -239,7 +239,7 @@ Public Class Form1
     End Sub
 
     Private Sub getTableData(ByVal shape As Microsoft.Office.Interop.PowerPoint.Shape, _
-                             ByVal add As String)
+                             ByVal shapename As String)
 
         Dim z As Integer
         Dim str As String
@@ -256,7 +256,7 @@ Public Class Form1
                             For z = 1 To .Table.Cell(Me.i, Me.j).Shape.TextFrame.TextRange.Sentences().Count
                                 str = .Table.Cell(Me.i, Me.j).Shape.TextFrame.TextRange.Sentences(z).Text
                                 If (str <> "") Then
-                                    generateWordWrap(shape, ClearZeroSpace(str), add, z, Me.i, Me.j, True)
+                                    generateWordWrap(shape, ClearZeroSpace(str), shapename, z, Me.i, Me.j, True)
                                 End If
                             Next
 
