@@ -53,7 +53,7 @@ Public Class KhWordWrap
             If OpenFileDialog2.ShowDialog() = DialogResult.OK Then
                 tbInputFile.Text = OpenFileDialog2.FileName
                 'filename(without extension)
-                tmpFilename = getFileDirectory(OpenFileDialog2.FileName)
+                tmpFilename = getFileNameWithoutExtension(OpenFileDialog2.FileName)
                 ' The output name is suggested from the input name, so C:\a\story.txt gives
                 ' C:\a\story(wrapped).txt.
                 tmpFilename = tmpFilename & "(wrapped).txt"
@@ -166,14 +166,14 @@ Public Class KhWordWrap
     ''' Removes the last extension by splitting on dots and joining every part except the last, so
     ''' C:\a\b.c.txt gives C:\a\b.c. A name with no dot is returned unchanged.
     ''' </summary>
-    Private Function getFileDirectory(ByVal filename As String) As String
+    Private Function getFileNameWithoutExtension(ByVal filename As String) As String
         Dim tmpfilename() As String = Nothing
         Dim strTmpFilename As String
         Dim i As Integer
         Try
             tmpfilename = filename.Split("."c)
             If tmpfilename.Length = 1 Then
-                getFileDirectory = tmpfilename(0)
+                getFileNameWithoutExtension = tmpfilename(0)
                 Exit Function
             End If
             For i = 0 To tmpfilename.Length - 2
@@ -181,7 +181,7 @@ Public Class KhWordWrap
             Next
             ' Removes the trailing dot that the loop adds after the final kept part.
             strTmpFilename = strTmpFilename.Remove(strTmpFilename.Length - 1, 1)
-            getFileDirectory = strTmpFilename
+            getFileNameWithoutExtension = strTmpFilename
         Catch ex As Exception
             MsgBox(ex.Message + ControlChars.CrLf + "Exception Source : " & ex.Source, MsgBoxStyle.Critical, "Sample Language Lab")
             Exit Function
